@@ -15,34 +15,35 @@ Friend Class Form1
     Private Shared m_InitializingDefInstance As Boolean
 
     ''' <summary>
-    ''' Declare without Ansi, Unicode or Auto marshals every String here as ANSI. A ByRef String can
-    ''' be changed by the call, so a variable passed to one may hold a different value afterwards.
+    ''' Declare without Ansi, Unicode or Auto marshals every String here as ANSI. A String, ByVal or
+    ''' ByRef, is copied back after the call, so a variable passed to one may hold a different value
+    ''' afterwards.
     ''' </summary>
     Private Declare Function PTK_Getinfo Lib "CDFPSK.DLL" () As Short
     Private Declare Function PTK_SetPrintSpeed Lib "CDFPSK.DLL" (ByVal speed As Short) As Integer
     Private Declare Function PTK_SetDarkness Lib "CDFPSK.DLL" (ByVal darkness As Short) As Integer
-    Private Declare Function PTK_DrawBarcode Lib "CDFPSK.DLL" (ByVal px As Integer, ByVal py As Integer, ByVal pdirec As Integer, ByRef typee As String, ByVal NarrowWidth As Integer, ByVal pHorizontal As Integer, ByVal pVertical As Integer, ByVal ptext As Byte, ByRef pstr As String) As Integer
+    Private Declare Function PTK_DrawBarcode Lib "CDFPSK.DLL" (ByVal px As Integer, ByVal py As Integer, ByVal pdirec As Integer, ByVal typee As String, ByVal NarrowWidth As Integer, ByVal pHorizontal As Integer, ByVal pVertical As Integer, ByVal ptext As Byte, ByVal pstr As String) As Integer
     Private Declare Function OpenPort Lib "CDFPSK.DLL" (ByVal OP As Integer) As Integer
     Private Declare Sub ClosePort Lib "CDFPSK.DLL" ()
-    Private Declare Function PTK_DrawTextTrueTypeW Lib "CDFPSK.DLL" (ByVal x As Integer, ByVal y As Integer, ByVal FHeight As Integer, ByVal FWidth As Integer, ByRef FType As String, ByVal Fspin As Integer, ByVal FWeight As Integer, ByVal FItalic As Integer, ByVal FUnline As Integer, ByVal FStrikeOut As Integer, ByRef id_name As String, ByRef data As String) As Integer
-    Private Declare Function PTK_PcxGraphicsDel Lib "CDFPSK.DLL" (ByRef pid As String) As Integer
-    Private Declare Function PTK_PcxGraphicsDownload Lib "CDFPSK.DLL" (ByRef pcxname As String, ByRef pcxpath As String) As Integer
+    Private Declare Function PTK_DrawTextTrueTypeW Lib "CDFPSK.DLL" (ByVal x As Integer, ByVal y As Integer, ByVal FHeight As Integer, ByVal FWidth As Integer, ByVal FType As String, ByVal Fspin As Integer, ByVal FWeight As Integer, ByVal FItalic As Integer, ByVal FUnline As Integer, ByVal FStrikeOut As Integer, ByVal id_name As String, ByVal data As String) As Integer
+    Private Declare Function PTK_PcxGraphicsDel Lib "CDFPSK.DLL" (ByVal pid As String) As Integer
+    Private Declare Function PTK_PcxGraphicsDownload Lib "CDFPSK.DLL" (ByVal pcxname As String, ByVal pcxpath As String) As Integer
     Private Declare Function PTK_PrintLabel Lib "CDFPSK.DLL" (ByVal number As Short, ByVal cpnumber As Short) As Integer
     Private Declare Function PTK_PrintPCX Lib "CDFPSK.DLL" (ByVal px As Short, ByVal py As Short, ByRef filename As String) As Integer
-    Private Declare Function PTK_DrawPcxGraphics Lib "CDFPSK.DLL" (ByVal x As Integer, ByVal y As Integer, ByRef gname As String) As Integer
+    Private Declare Function PTK_DrawPcxGraphics Lib "CDFPSK.DLL" (ByVal x As Integer, ByVal y As Integer, ByVal gname As String) As Integer
     Private Declare Function PTK_DrawLineOr Lib "CDFPSK.DLL" (ByVal px As Short, ByVal py As Short, ByVal plength As Short, ByVal pH As Short) As Integer
     Private Declare Function GetErrState Lib "CDFPSK.DLL" () As Short
     Private Declare Function PTK_SetLabelHeight Lib "CDFPSK.DLL" (ByVal lheight As Short, ByVal gapH As Short, ByVal gapOffset As Short, ByVal bFlag As Boolean) As Short
     Private Declare Function PTK_SetLabelWidth Lib "CDFPSK.DLL" (ByVal lwidth As Short) As Short
     Private Declare Function SetPCComPort Lib "CDFPSK.DLL" (ByVal BaudRate As Short, ByVal HandShake As Boolean) As Short
-    Private Declare Function PTK_DrawText Lib "CDFPSK.DLL" (ByVal px As Short, ByVal py As Short, ByVal pdirec As Short, ByVal pFont As Short, ByVal pHorizontal As Short, ByVal pVertical As Short, ByVal ptext As Byte, ByRef pstr As String) As Integer
+    Private Declare Function PTK_DrawText Lib "CDFPSK.DLL" (ByVal px As Short, ByVal py As Short, ByVal pdirec As Short, ByVal pFont As Short, ByVal pHorizontal As Short, ByVal pVertical As Short, ByVal ptext As Byte, ByVal pstr As String) As Integer
     Private Declare Function PTK_DrawRectangle Lib "CDFPSK.DLL" (ByVal px As Short, ByVal py As Short, ByVal thickness As Short, ByVal pEx As Short, ByVal pEy As Short) As Integer
     ''' <summary>
     ''' Windows appends ".DLL" to a library name that has no extension, so these two entries load
     ''' the same CDFPSK.DLL as the others.
     ''' </summary>
-    Private Declare Function PTK_DrawBar2D_Pdf417 Lib "CDFPSK" (ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal v As Integer, ByVal s As Integer, ByVal c As Integer, ByVal px As Integer, ByVal py As Integer, ByVal r As Integer, ByVal l As Integer, ByVal t As Integer, ByVal o As Integer, ByRef LRTSTR As String) As Long
-    Private Declare Function PTK_DrawBar2D_QR Lib "CDFPSK" (ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal v As Integer, ByVal o As Integer, ByVal r As Integer, ByVal m As Integer, ByVal g As Integer, ByVal s As Integer, ByRef LRTSTR As String) As Long
+    Private Declare Function PTK_DrawBar2D_Pdf417 Lib "CDFPSK" (ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal v As Integer, ByVal s As Integer, ByVal c As Integer, ByVal px As Integer, ByVal py As Integer, ByVal r As Integer, ByVal l As Integer, ByVal t As Integer, ByVal o As Integer, ByVal LRTSTR As String) As Long
+    Private Declare Function PTK_DrawBar2D_QR Lib "CDFPSK" (ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal v As Integer, ByVal o As Integer, ByVal r As Integer, ByVal m As Integer, ByVal g As Integer, ByVal s As Integer, ByVal LRTSTR As String) As Long
 
     Public Sub New()
         MyBase.New()
@@ -100,7 +101,7 @@ Friend Class Form1
         Dim somepath As String
         somefile = "PCX"
         PTK_PcxGraphicsDel(somefile)
-        ' The ByRef call above may have changed somefile, so it is set again. Delete, download and
+        ' The call above may have changed somefile, so it is set again. Delete, download and
         ' draw must all use the same name "PCX".
         somefile = "PCX"
         somepath = "logo.pcx"
