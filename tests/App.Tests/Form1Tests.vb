@@ -1,19 +1,13 @@
-Imports System.IO
-Imports Xunit
-
 Public Class Form1Tests
-    Private Shared Function PrintLabel() As String()
+    <Fact>
+    Public Sub PrintClickSendsTheWholeLabelToThePrinter()
         Dim output As String = Path.GetTempFileName()
         Environment.SetEnvironmentVariable("CDFPSK_OUT", output)
         Dim form As Project1.Form1 = Project1.Form1.DefInstance
         form.Show()
         form.Command1.PerformClick()
         form.Close()
-        Return File.ReadAllLines(output)
-    End Function
 
-    <Fact>
-    Public Sub PrintClickSendsTheWholeLabelToThePrinter()
         Assert.Equal(New String() {
             "OpenPort 255",
             "PTK_SetDarkness 10",
@@ -32,6 +26,6 @@ Public Class Form1Tests
             "PTK_DrawBar2D_QR 420 120 180 180 0 3 2 0 0 ""Sample Printing Works""",
             "PTK_DrawTextTrueTypeW 80 260 19 0 ""Arial"" 1 700 0 0 0 ""A3"" ""Use different id_name for different Truetype font objects""",
             "PTK_PrintLabel 1 1",
-            "ClosePort"}, PrintLabel())
+            "ClosePort"}, File.ReadAllLines(output))
     End Sub
 End Class
