@@ -244,7 +244,7 @@ namespace Project1
             string FType = "Arial";
             int FWidth = 1, FWeight = 400, FItalic = 0, FUnline = 0, FStrikeOut = 0;
             string id_name = "AB", Data = "PosteK Printer";
-            PTK_DrawTextTrueTypeW(x, y, FHeight, Fspin, ref FType, FWidth, FWeight, FItalic, FUnline, FStrikeOut, ref id_name, ref Data);
+            PTK_DrawTextTrueTypeW(x, y, FHeight, FWidth, ref FType, Fspin, FWeight, FItalic, FUnline, FStrikeOut, ref id_name, ref Data);
 
             short Px = 100, Py = 100, pDirec = 0, pFont = 2, pHorizontal = 1, pVertical = 1;
             byte pText = 78;// N

@@ -17,7 +17,7 @@ public class Form1Tests
 
         // The TrueType line is checked up to its text, which names a maker.
         string[] lines = File.ReadAllLines(output);
-        Assert.StartsWith("PTK_DrawTextTrueTypeW 80 50 40 0 \"Arial\" 1 400 0 0 0 \"AB\" \"", lines[5]);
+        Assert.StartsWith("PTK_DrawTextTrueTypeW 80 50 40 1 \"Arial\" 0 400 0 0 0 \"AB\" \"", lines[5]);
         Assert.Equal(new[] {
             "OpenPort 1",
             "PTK_SetDarkness 10",
