@@ -234,9 +234,9 @@ namespace Project1
             string str = "123456789012345678901234567890";
             int px = 20, py = 10, pdirec = 0;
             string typee = "1";
-            int pstr = 2, Horizontal = 2, Vertical = 60;
+            int NarrowWidth = 2, Horizontal = 2, Vertical = 60;
             byte pN = 66;
-            PTK_DrawBarcode(px, py, pdirec, ref typee, pstr, Horizontal, Vertical, pN, ref str);
+            PTK_DrawBarcode(px, py, pdirec, ref typee, NarrowWidth, Horizontal, Vertical, pN, ref str);
 
             PTK_DrawLineOr(50, 180, 2, 100);
 
