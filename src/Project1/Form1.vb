@@ -172,17 +172,15 @@ Friend Class Form1
         drawrr = PTK_DrawTextTrueTypeW(x, y, FHeight, FWidth, FType, Fspin, FWeight, FItalic, FUnline, FStrikeOut, id_name, data)
 
         Dim inii As Integer
-        ' Both pp and text are Byte, because the As clause applies to every name in the list.
-        Dim pp, text As Byte
-        ' All three are Int16 for the same reason.
+        Dim text As Byte
+        ' All three are Int16, because the As clause applies to every name in the list.
         Dim pdirecc, pHoriz, pVerti As Int16
         Dim pfontt As Int16
 
         Dim xx As Int16
         Dim yy As Int16
         Dim str As String
-        pp = 78
-        text = pp
+        text = 78
         xx = 80
         yy = 168
         pdirecc = 0
