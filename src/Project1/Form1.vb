@@ -116,7 +116,6 @@ Friend Class Form1
         Dim typee As String
         Dim pstr As String
 
-        Dim inti As Integer
         Dim px As Integer
         Dim py As Integer
         Dim pdirec As Integer
@@ -136,12 +135,11 @@ Friend Class Form1
         ptext = 66
 
 
-        inti = PTK_DrawBarcode(px, py, pdirec, typee, NarrowWidth, pHorizontal, pVertical, ptext, pstr)
+        PTK_DrawBarcode(px, py, pdirec, typee, NarrowWidth, pHorizontal, pVertical, ptext, pstr)
 
         PTK_DrawLineOr(58, 100, 500, 3)
 
 
-        Dim drawrr As Integer
         Dim x As Integer
         Dim y As Integer
         Dim FHeight As Integer
@@ -169,9 +167,8 @@ Friend Class Form1
         id_name = "A1"
         data = "TrueTypeFont"
         ' Call function
-        drawrr = PTK_DrawTextTrueTypeW(x, y, FHeight, FWidth, FType, Fspin, FWeight, FItalic, FUnline, FStrikeOut, id_name, data)
+        PTK_DrawTextTrueTypeW(x, y, FHeight, FWidth, FType, Fspin, FWeight, FItalic, FUnline, FStrikeOut, id_name, data)
 
-        Dim inii As Integer
         Dim text As Byte
         ' All three are Int16, because the As clause applies to every name in the list.
         Dim pdirecc, pHoriz, pVerti As Int16
@@ -188,10 +185,9 @@ Friend Class Form1
         pHoriz = 1
         pVerti = 1
         str = ("Internal Soft Font")
-        inii = PTK_DrawText(xx, yy, pdirecc, pfontt, pHoriz, pVerti, text, str)
+        PTK_DrawText(xx, yy, pdirecc, pfontt, pHoriz, pVerti, text, str)
 
 
-        Dim Reval As Long
         Dim x1 As Integer
         Dim y1 As Integer
         Dim w As Integer
@@ -219,10 +215,9 @@ Friend Class Form1
         o = 0
         LRTSTR = "1234567890"
         '// Call function
-        Reval = PTK_DrawBar2D_Pdf417(x1, y1, w, v, s, c, px1, py1, r, l, t, o, LRTSTR)
+        PTK_DrawBar2D_Pdf417(x1, y1, w, v, s, c, px1, py1, r, l, t, o, LRTSTR)
 
 
-        Dim Reval1 As Long
         Dim x2 As Integer
         Dim y2 As Integer
         Dim w1 As Integer
@@ -245,10 +240,9 @@ Friend Class Form1
         s1 = 0
         LRTSTR1 = "Sample Printing Works"
         '// Call function
-        Reval1 = PTK_DrawBar2D_QR(x2, y2, w1, v1, o1, r1, m, g, s1, LRTSTR1)
+        PTK_DrawBar2D_QR(x2, y2, w1, v1, o1, r1, m, g, s1, LRTSTR1)
 
 
-        Dim rtfttt As Integer
         Dim xxx As Integer
         Dim yyy As Integer
         Dim FHeighttt As Integer
@@ -274,7 +268,7 @@ Friend Class Form1
         id_namee = "A3"
         datae = "Use different id_name for different Truetype font objects"
         ' Call function
-        rtfttt = PTK_DrawTextTrueTypeW(xxx, yyy, FHeighttt, FWidthtt, FTypeee, Fspintt, FWeightt, FItalict, FUnlinet, FStrikeOutt, id_namee, datae)
+        PTK_DrawTextTrueTypeW(xxx, yyy, FHeighttt, FWidthtt, FTypeee, Fspintt, FWeightt, FItalict, FUnlinet, FStrikeOutt, id_namee, datae)
 
         PTK_PrintLabel(1, 1)
         ClosePort()
