@@ -172,7 +172,7 @@ Friend Class Form1
         Dim text As Byte
         ' All three are Int16, because the As clause applies to every name in the list.
         Dim pdirecc, pHoriz, pVerti As Int16
-        Dim pfontt As Int16
+        Dim pFont As Int16
 
         Dim xx As Int16
         Dim yy As Int16
@@ -181,11 +181,11 @@ Friend Class Form1
         xx = 80
         yy = 168
         pdirecc = 0
-        pfontt = 3
+        pFont = 3
         pHoriz = 1
         pVerti = 1
         str = ("Internal Soft Font")
-        PTK_DrawText(xx, yy, pdirecc, pfontt, pHoriz, pVerti, text, str)
+        PTK_DrawText(xx, yy, pdirecc, pFont, pHoriz, pVerti, text, str)
 
 
         Dim x1 As Integer
